@@ -109,7 +109,8 @@ Public Class ScanSnapControl
     ''' <param name="saveFolPath"></param>
     ''' <param name="dfltFlag">True：親フォルダにデフォルト指定する　False：親フォルダを空白</param>
     Public Sub CreateScanSnapIniFile(ByVal saveFolPath As String, ByVal dfltFlag As Boolean)
-        Dim strBuilder As New StringBuilder()
+        ' Sized to the path, so the builder is one chunk: Mono copies a builder of several chunks back wrongly.
+        Dim strBuilder As New StringBuilder(RenkeiIniPath.Length)
         ' The INI file is deleted first because WritePrivateProfileString only adds or updates
         ' keys. Without the delete, a SaveFolder or TemplateScanning key left from a run with the
         ' other dfltFlag would remain in the file.

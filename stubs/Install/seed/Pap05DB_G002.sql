@@ -1,0 +1,20 @@
+-- Seed of the e-PAP cloud group G002's DB (stand-in data).
+DELETE FROM M_FwkUser;
+DELETE FROM M_CmmKomonsakiInfo;
+DELETE FROM M_CmmKomonsakiShoriKbn;
+DELETE FROM M_NenShainInfo2024;
+
+INSERT INTO M_FwkUser (JimushoID, UserID, KomonsakiUserFlg) VALUES
+ ('Jalnorex00', 'cloud01', 'False'),
+ ('Jalnorex00', 'cloud02', 'False'),
+ ('Jalnorex00', 'cloudkmn', 'True');
+
+INSERT INTO M_CmmKomonsakiInfo (JimushoID, NaibuID, KomonsakiID, KomonsakiName, FromJigyoNendo, ToJigyoNendo) VALUES
+ ('Jalnorex00', 1, '2001', 'クラウド第二物産', '2024-04-01', '2025-03-31');
+
+INSERT INTO M_CmmKomonsakiShoriKbn (JimushoID, NaibuID, SubSystemID, SubSystemUseFlg, FromJigyoNendo, ToJigyoNendo, DataVersion) VALUES
+ ('Jalnorex00', 1, 'Nen', 'True', '2024-01-01', '2024-12-31', '2024'),
+ ('Jalnorex00', 1, 'Kkt', 'True', '2024-01-01', '2024-12-31', '2024');
+
+INSERT INTO M_NenShainInfo2024 (JimushoID, NaibuID, KanriID, ShainCode, ShainName, TeiseiTaihiKbn) VALUES
+ ('Jalnorex00', 1, 1, 'D01', '空山三郎', '0');
