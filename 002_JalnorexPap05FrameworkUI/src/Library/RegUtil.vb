@@ -4,22 +4,12 @@ Namespace Global.Jalnorex.Pap05.Framework.Library
 
     ''' <summary>
     ''' フレームワークのレジストリ値（HKLM SOFTWARE\[WOW6432Node\]JalnorexSoftware\ePAP、
-    ''' ForceCloud が True の間は …\ePAPCloud）を読む。
+    ''' クラウドのときは …\ePAPCloud）を読む。ForceCloud が True の間、CloudUtil は ePAPCloud を読む。
     ''' </summary>
     Public Class RegUtil
 
         ''' <summary>True の間、ePAPCloud キーを読む</summary>
         Public Shared Property ForceCloud As Boolean = False
-
-        ''' <summary>
-        ''' 値を文字列で取得する（ForceCloud に従う）。
-        ''' </summary>
-        ''' <param name="subKey">製品キーの下のサブキー（例 "\SystemInfo"、"" で製品キーそのもの）</param>
-        ''' <param name="valueName">値の名前</param>
-        ''' <returns>値。キーか値がなければ Nothing</returns>
-        Public Shared Function GetValue(ByVal subKey As String, ByVal valueName As String) As String
-            Return GetValue(subKey, valueName, ForceCloud)
-        End Function
 
         ''' <summary>
         ''' 値を文字列で取得する（クラウドかどうかを指定）。
