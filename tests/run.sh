@@ -12,6 +12,9 @@ export EPAP_STANDIN_ROOT=$(mktemp -d)
 trap 'standins_stop; rm -rf "$EPAP_STANDIN_ROOT"' EXIT
 standins_start "$EPAP_STANDIN_ROOT"
 export EPAP_CLOUD_DATA=$EPAP_STANDIN_ROOT/CloudData.xml
+# A temp folder with a Japanese name, as a Windows user with a Japanese user name has (ScanSnap GetInfo's path).
+export TMPDIR=$EPAP_STANDIN_ROOT/一時フォルダ LANG=C.UTF-8
+mkdir -p "$TMPDIR"
 set +e
 MONO_IOMAP=all xvfb-run -a mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
   "$out/ePAPAIOCRSupportTool.Tests.dll" -noshadow | tee "$EPAP_STANDIN_ROOT/xunit.log"

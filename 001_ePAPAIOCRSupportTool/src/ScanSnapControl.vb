@@ -600,8 +600,9 @@ Public Class ScanSnapControl
         stScanInfo.Mode = 0
         stScanInfo.FileName = New Byte(255) {}
 
-        ' Trailing NULs are trimmed so that the path's byte length is not inflated.
-        Dim bin As Byte() = System.Text.Encoding.ASCII.GetBytes(iniPath.TrimEnd(Chr(0)))
+        ' Trailing NULs are trimmed so that the path's byte length is not inflated. The path is in
+        ' the system's ANSI code page, so a user name outside ASCII stays as it is.
+        Dim bin As Byte() = System.Text.Encoding.Default.GetBytes(iniPath.TrimEnd(Chr(0)))
         Array.Copy(bin, stScanInfo.FileName, bin.Length)
 
         ' データサイズの格納
@@ -744,9 +745,9 @@ Public Class ScanSnapControl
     Private Structure CopyDataStruct
         ''' <summary>
         ''' The field order must follow the Win32 COPYDATASTRUCT layout: dwData, then cbData, then
-        ''' lpData.
+        ''' lpData. dwData is pointer-sized there (ULONG_PTR), so it is an IntPtr here.
         ''' </summary>
-        Public dwData As Int32             ' データ
+        Public dwData As IntPtr            ' データ
         Public cbData As Int32             ' データサイズ
         Public lpData As IntPtr            ' データへのポインタ
     End Structure

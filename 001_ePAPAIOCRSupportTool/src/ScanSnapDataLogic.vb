@@ -230,6 +230,7 @@ Public Class ScanSnapDataLogic
             conStr.Append(";user id=")
             conStr.Append(dbUserID)
         End If
+        If reg IsNot Nothing Then reg.Close()
 
         Return New SqlConnection(conStr.ToString())
 

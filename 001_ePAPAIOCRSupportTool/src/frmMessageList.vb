@@ -22,7 +22,7 @@ Public Class frmMessageList
     '------------------------------------------------------------------------------------------------------
     Private Sub frmMessageList_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Adds one block per failed employee with client number and name, employee code and name,
-        ' and the reason, separated by blank lines.
+        ' and the reason, separated by blank lines. A failed client folder has empty employee values.
         Dim msg As String = "以下の社員についてフォルダの作成に失敗しました。" & vbNewLine
         For Each err As ScanSnapCommonUtil.strcErrList In errList
             msg = msg & vbNewLine & "《顧問先》" & vbNewLine & "　No：" & err.komonsakiID & "  名称：" & err.komonsakiName & vbNewLine &

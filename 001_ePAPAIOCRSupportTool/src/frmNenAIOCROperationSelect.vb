@@ -111,6 +111,7 @@ Public Class frmNenAIOCROperationSelect
 
         If regKey IsNot Nothing Then
             installValue = CStr(regKey.GetValue("Install", ""))
+            regKey.Close()
         End If
 
         ' A missing key or value gives an empty string and so False; the match ignores case and

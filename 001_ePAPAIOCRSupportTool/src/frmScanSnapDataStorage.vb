@@ -493,8 +493,19 @@ Public Class frmScanSnapDataStorage
             '顧問先単位のフォルダ作成
             komonsakiFolPath = rootFolPath & "\" & kmnInfDR("komonsakiID") & "_" & kmnInfDR("KomonsakiName")
             ' CreateDirectory also creates rootFolPath if it is missing and does nothing for an
-            ' existing folder, so running again is harmless.
-            System.IO.Directory.CreateDirectory(komonsakiFolPath)
+            ' existing folder, so running again is harmless. A failing client folder is recorded
+            ' like a failing employee folder, without employee values, and its employees are skipped.
+            Try
+                System.IO.Directory.CreateDirectory(komonsakiFolPath)
+            Catch ex As Exception
+                Dim errInfo As New strcErrList
+                errInfo.komonsakiID = kmnInfDR("komonsakiID")
+                errInfo.komonsakiName = kmnInfDR("KomonsakiName")
+                errInfo.exError = ex.Message
+
+                shaineErrList.Add(errInfo)
+                Continue For
+            End Try
 
             'DataVersionが存在しない場合はスキップ
             dataVersion = kmnInfDR("DataVersionNen")

@@ -144,6 +144,7 @@ Public Class frmePAPCloudLogin
                 ' Covers both an empty group list and no GroupID match.
                 If selectedGroup Is Nothing Then
                     MessageBox.Show("このユーザIDでは取込処理をおこなうことができません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    cusUtil.Logout(strcCloudInfo.userID)
                     Return 0
                 Else
                     ' authKey must be stored before the LoginGroup call below uses it.
@@ -182,6 +183,7 @@ Public Class frmePAPCloudLogin
             Else
                 'ログインエラー処理
                 MessageBox.Show(groupLogin.ReturnMessage, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                cusUtil.Logout(strcCloudInfo.userID)
                 Return 0
             End If
 
@@ -193,8 +195,8 @@ Public Class frmePAPCloudLogin
             'ログインエラー処理
             MessageBox.Show("e-PAPクラウドのサーバが現在利用できません。申し訳ありませんが、しばらく待ってから再度、e-PAPクラウドを起動してください。" & vbCrLf & "エラーの内容：" & CloudEx.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
-            ' Only this exception path logs out, and only when the first login succeeded, so a
-            ' failure during group login or configuration closes the session.
+            ' Logs out only when the first login succeeded, so a failure during group login or
+            ' configuration closes the session, as a group that fails without an exception does.
             If loginResult.ReturnCode.Equals("00") Then
                 cusUtil.Logout(strcCloudInfo.userID)
             End If

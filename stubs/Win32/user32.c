@@ -3,8 +3,7 @@
  * ScanSnap Home's linkage commands SS_NOTIFY (reserve/release control), SS_GETINFO (writes an
  * info INI file) and SS_SCAN. Built as libuser32.so, which Mono finds for "user32.dll" in the
  * app folder or on LD_LIBRARY_PATH. The control state lives in the calling process.
- * The structures are laid out as ScanSnapControl.vb declares them (see below), not as Win32's
- * COPYDATASTRUCT (ULONG_PTR dwData) is. */
+ * The structures are laid out as Win32 and ScanSnapControl.vb declare them (see below). */
 #include <stdio.h>
 #include <stdint.h>
 #include <string.h>
@@ -15,8 +14,8 @@
 #define SS_HWND       ((intptr_t)0x55AA)  /* the stand-in ScanSnap Home's window handle */
 #define NAME_LEN      255
 
-/* CopyDataStruct as declared in ScanSnapControl.vb: Int32, Int32, IntPtr (4 + 4 + 8 on x64). */
-typedef struct { int32_t dwData; int32_t cbData; void *lpData; } CopyDataStruct;
+/* Win32's COPYDATASTRUCT: ULONG_PTR dwData, DWORD cbData, PVOID lpData (8 + 4 + 4 padding + 8 on x64). */
+typedef struct { uintptr_t dwData; uint32_t cbData; void *lpData; } CopyDataStruct;
 
 #pragma pack(push, 4)
 typedef struct { int32_t Mode; char AppName[NAME_LEN]; } SS_NOTIFY;                      /* dwData 2 */
@@ -91,11 +90,11 @@ intptr_t SendMessage(intptr_t hWnd, int32_t msg, intptr_t wParam, intptr_t lPara
     if (hWnd != SS_HWND || msg != WM_COPYDATA || !cds || !cds->lpData) return 0;
     switch (cds->dwData) {
     case 2:
-        return cds->cbData >= (int32_t)sizeof(SS_NOTIFY) ? notify(cds->lpData) : SS_PARAM_ERROR;
+        return cds->cbData >= sizeof(SS_NOTIFY) ? notify(cds->lpData) : SS_PARAM_ERROR;
     case 5:
-        return cds->cbData >= (int32_t)sizeof(SS_GETINFO) ? getinfo(cds->lpData) : SS_PARAM_ERROR;
+        return cds->cbData >= sizeof(SS_GETINFO) ? getinfo(cds->lpData) : SS_PARAM_ERROR;
     case 33:
-        return cds->cbData >= (int32_t)sizeof(SS_SCAN) ? scan(cds->lpData) : SS_PARAM_ERROR;
+        return cds->cbData >= sizeof(SS_SCAN) ? scan(cds->lpData) : SS_PARAM_ERROR;
     }
     return SS_PARAM_ERROR;                           /* unknown command */
 }

@@ -98,6 +98,32 @@ Public Class OnPremisesTests
     End Sub
 
     <Fact>
+    Public Sub AClientFolderThatFailsIsListedAndTheRunGoesOn()
+        Dim longName As String = New String("長"c, 100)
+        Dim driver As New UiDriver
+        Dim failed As String = Nothing
+        driver.Act(Sub(f)
+                       UiDriver.Find(Of RadioButton)(f, "rdbKkt").Checked = True
+                       StandIn.Click(f, "btnCreateDataStorage")
+                       f.Close()
+                   End Sub).AnswerMessage().Act(
+                   Sub(f)
+                       failed = UiDriver.Find(Of TextBox)(f, "txtMessage").Text
+                       f.Close()
+                   End Sub)
+        StandIn.Execute("Pap05DB", "UPDATE M_CmmKomonsakiInfo SET KomonsakiName = @Name WHERE NaibuID = 1", New SqlParameter("@Name", longName))
+        Try
+            StandIn.ShowDataStorage(False, driver)
+        Finally
+            StandIn.Execute("Pap05DB", "UPDATE M_CmmKomonsakiInfo SET KomonsakiName = @Name WHERE NaibuID = 1", New SqlParameter("@Name", "青空商事株式会社"))
+        End Try
+
+        Assert.Equal("データ保存先の作成処理が終了しました。", driver.Messages.Single())
+        Assert.Contains("　No：0001  名称：" & longName, failed)
+        Assert.True(Directory.Exists(Path.Combine(OfficeDataLib, "確定申告AI-OCR読取書類", "0004_佐藤税務相談")))
+    End Sub
+
+    <Fact>
     Public Sub DatalibPathFallsBackToTheRegistryWithoutAnOfficePath()
         Dim datalib As String = Nothing
         StandIn.Execute("Pap05DB", "UPDATE M_CmmJimushoInfo SET ExportFolderPath = @Path WHERE JimushoID = 'Jalnorex00'", New SqlParameter("@Path", " "))

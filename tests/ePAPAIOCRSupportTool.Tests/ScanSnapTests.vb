@@ -123,6 +123,10 @@ Public Class ScanSnapTests
         Assert.Equal("制御権が取得されていないため、スキャンできませんでした。" & vbCrLf & "（コード：Scan.4）", scan.Message)
         Assert.True(control.Reserve().IsSuccess)
         Assert.True(control.Reserve().IsSuccess)
+        ' tests/run.sh gives the tests a temp folder with a Japanese name, as a Japanese user name does.
+        Dim info As ScanSnapControl.ResultData = control.GetInfo()
+        Assert.True(info.IsSuccess, info.Message)
+        Assert.Contains("Reserved=Jalnorex_AIOCR_Nen", File.ReadAllText(info.FilePath))
         Assert.True(control.Scan(False).IsSuccess)
         Assert.True(control.Release().IsSuccess)
         Assert.True(control.Release().IsSuccess)
