@@ -131,7 +131,6 @@ Public Class frmKomonsakiSelect
         Dim strValue As String
         Dim tempDate As Date
         Dim jcal As New System.Globalization.JapaneseCalendar
-        Dim periodSuffix As String
         Dim periodSuffixList As New List(Of String)
         periodSuffixList.Add("From")
         periodSuffixList.Add("To")

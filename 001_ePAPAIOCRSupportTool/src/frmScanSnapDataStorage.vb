@@ -406,7 +406,6 @@ Public Class frmScanSnapDataStorage
     Private Sub GetNenShainInfo()
 
         'DataVersionNen単位で複数のテーブルが存在する。
-        Dim tblShain As New DataTable
         ' A fresh DataSet on every click keeps out tables from an earlier run. For KKT it stays
         ' empty, so only client folders are made.
         shainDS = New DataSet

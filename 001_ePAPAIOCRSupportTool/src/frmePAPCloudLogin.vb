@@ -114,7 +114,6 @@ Public Class frmePAPCloudLogin
     ''' </summary>
     ''' <returns>1:正常終了、0:処理中エラー発生</returns>
     Private Function ePAPCloudLogin() As Integer
-        Dim flgWkLogin As Boolean = False
         Dim cusUtil As New CloudUtil
         Dim groupLogin As LoginGroupModel
         ' Created up front because the catch block reads loginResult.ReturnCode even when Login
