@@ -36,10 +36,9 @@ Public Class Main
 
             Case 1
                 'クラウド版のとき
-                Dim structCloudInfo As New strcCloudInfo
                 ' All strcCloudInfo fields are Shared, so this new value holds no data of its own;
                 ' the cloud login fills the shared cloudInfo that is read back below.
-                frmePAPCloudLogin.cloudInfo = structCloudInfo
+                frmePAPCloudLogin.cloudInfo = New strcCloudInfo
                 strcCloudInfo.isCloud = True
 
                 ' Results other than OK or Cancel also end the tool.

@@ -269,8 +269,7 @@ Public Class ScanSnapControl
     Public Function Reserve() As ResultData
         Dim retData As New ResultData()
         Try
-            Dim hWnd As IntPtr = IntPtr.Zero
-            hWnd = HandleScanSnapHome()
+            Dim hWnd As IntPtr = HandleScanSnapHome()
             If hWnd = IntPtr.Zero Then
                 retData.IsSuccess = False
                 retData.Message = "ScanSnap Homeが起動できませんでした。"
@@ -314,8 +313,7 @@ Public Class ScanSnapControl
                 Directory.CreateDirectory(infoDir)
             End If
 
-            Dim hWnd As IntPtr = IntPtr.Zero
-            hWnd = HandleScanSnapHome()
+            Dim hWnd As IntPtr = HandleScanSnapHome()
             If hWnd = IntPtr.Zero Then
                 retData.IsSuccess = False
                 retData.Message = "ScanSnap Homeが起動できませんでした。"
@@ -348,8 +346,7 @@ Public Class ScanSnapControl
     Public Function Scan(ByVal isSingleSideScan As Boolean) As ResultData
         Dim retData As New ResultData()
         Try
-            Dim hWnd As IntPtr = IntPtr.Zero
-            hWnd = HandleScanSnapHome()
+            Dim hWnd As IntPtr = HandleScanSnapHome()
             If hWnd = IntPtr.Zero Then
                 retData.IsSuccess = False
                 retData.Message = "ScanSnap Homeが起動できませんでした。"
@@ -378,8 +375,7 @@ Public Class ScanSnapControl
     Public Function Release() As ResultData
         Dim retData As New ResultData()
         Try
-            Dim hWnd As IntPtr = IntPtr.Zero
-            hWnd = HandleScanSnapHome()
+            Dim hWnd As IntPtr = HandleScanSnapHome()
             If hWnd = IntPtr.Zero Then
                 retData.IsSuccess = False
                 retData.Message = "ScanSnap Homeが起動できませんでした。"
@@ -530,7 +526,7 @@ Public Class ScanSnapControl
 
         ' The buffer holds up to 50 characters. If the VERSION key is missing, the buffer is empty
         ' and the version parses as 0.0, which the callers treat as a Manager below 10.
-        ScanSnapControl.GetPrivateProfileString("COMMON", "VERSION", "", buffer, bufferLen, iniPath)
+        GetPrivateProfileString("COMMON", "VERSION", "", buffer, bufferLen, iniPath)
 
         Return New Version(buffer.ToString())
     End Function
@@ -577,7 +573,7 @@ Public Class ScanSnapControl
         ' SendMessage blocks until ScanSnap Home has handled the message. Its return value is the
         ' result code that GetMessage maps. The copied data is needed only during this call, which
         ' is why the memory is freed right after it.
-        returnValue = CType(ScanSnapControl.SendMessage(hWnd, ScanSnapControl.WM_COPYDATA, IntPtr.Zero, s).ToInt32, Int32)
+        returnValue = SendMessage(hWnd, WM_COPYDATA, IntPtr.Zero, s).ToInt32
 
         ' SS_NOTIFY構造体を解放する
         Marshal.FreeCoTaskMem(s.lpData)
@@ -614,7 +610,7 @@ Public Class ScanSnapControl
 
         ' WM_COPYDATAメッセージを送信する
         Dim returnValue As Int32
-        returnValue = CType(ScanSnapControl.SendMessage(hWnd, ScanSnapControl.WM_COPYDATA, IntPtr.Zero, s).ToInt32, Int32)
+        returnValue = SendMessage(hWnd, WM_COPYDATA, IntPtr.Zero, s).ToInt32
 
         ' SS_GETINFO構造体を解放する
         Marshal.FreeCoTaskMem(s.lpData)
@@ -650,7 +646,7 @@ Public Class ScanSnapControl
 
         ' WM_COPYDATAメッセージを送信する
         Dim returnValue As Int32
-        returnValue = CType(ScanSnapControl.SendMessage(hWnd, ScanSnapControl.WM_COPYDATA, IntPtr.Zero, s).ToInt32, Int32)
+        returnValue = SendMessage(hWnd, WM_COPYDATA, IntPtr.Zero, s).ToInt32
 
         ' SS_SCAN構造体を解放する
         Marshal.FreeCoTaskMem(s.lpData)

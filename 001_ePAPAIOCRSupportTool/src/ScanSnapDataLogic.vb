@@ -90,12 +90,9 @@ Public Class ScanSnapDataLogic
     ''' <remarks></remarks>
     Public Function SelectJimushoInfo(cloudInfo As ScanSnapCommonUtil.strcCloudInfo) As DataSet
 
-        Dim ds As DataSet
         Dim sql As String = "SELECT * FROM M_CmmJimushoInfo WHERE JimushoID = 'Jalnorex00'"
 
-        ds = SelectDS(cloudInfo, "JimushoInfo", sql, Nothing)
-
-        Return ds
+        Return SelectDS(cloudInfo, "JimushoInfo", sql, Nothing)
 
     End Function
 
@@ -107,16 +104,13 @@ Public Class ScanSnapDataLogic
     ''' <remarks></remarks>
     Public Function SelectUserInfo(cloudInfo As ScanSnapCommonUtil.strcCloudInfo, ByVal jimushoID As String) As DataSet
 
-        Dim ds As DataSet
         Dim sql As String = "SELECT * FROM M_FwkUser WHERE JimushoID = @JimushoID"
         Dim paramList As New List(Of SqlParameter)
         ' A parameter whose value is Nothing is sent without a value and the query fails, so
         ' Nothing is replaced by an empty string.
         paramList.Add(New SqlParameter("@JimushoID", If(jimushoID, String.Empty)))
 
-        ds = SelectDS(cloudInfo, "UserInfoList", sql, paramList)
-
-        Return ds
+        Return SelectDS(cloudInfo, "UserInfoList", sql, paramList)
 
     End Function
 
@@ -136,7 +130,6 @@ Public Class ScanSnapDataLogic
         Dim pTrans As SqlTransaction
 
         If con Is Nothing Then
-            pCon = New SqlConnection
             pCon = CreateSqlCon(cloudInfo)
             pCon.Open()
             pTrans = pCon.BeginTransaction
@@ -202,9 +195,8 @@ Public Class ScanSnapDataLogic
     ''' </summary>
     Private Function CreateSqlCon(cloudInfo As ScanSnapCommonUtil.strcCloudInfo, Optional ByVal dataBase As String = "Pap05DB") As SqlConnection
 
-        Dim reg As RegistryKey = Nothing
         ' The key is opened read-only and is read only when isCloud is False.
-        reg = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\JalnorexSoftware\ePap\DataBase\Pap05DB", False)
+        Dim reg As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\WOW6432Node\JalnorexSoftware\ePap\DataBase\Pap05DB", False)
 
         Dim conStr As New System.Text.StringBuilder()
 
@@ -288,9 +280,6 @@ Public Class ScanSnapDataLogic
             ' Writes the padded last block; without it the output lacks its final block. When
             ' decoding, bad padding or a wrong key throws here.
             encStream.FlushFinalBlock()
-
-            '暗号後のデータ用サイズ再設定
-            ReDim rtnBuff(sourceData.Length)
 
             rtnBuff = output.ToArray
 
