@@ -627,22 +627,22 @@ Public Class ScanSnapControl
         s.dwData = 33
 
         ' SS_SCAN構造体
-        Dim notifyStructure As SS_SCAN
-        notifyStructure.Mode = 0
+        Dim scanStructure As SS_SCAN
+        scanStructure.Mode = 0
         ' A Boolean field in a sequential structure marshals as a 4-byte Win32 BOOL, so changing
         ' its type changes the layout ScanSnap Home reads.
-        notifyStructure.ScanningSide = singleSideScan
-        notifyStructure.AppName = New Byte(255) {}
+        scanStructure.ScanningSide = singleSideScan
+        scanStructure.AppName = New Byte(255) {}
 
         Dim bin As Byte() = System.Text.Encoding.ASCII.GetBytes(AppName)
-        Array.Copy(bin, notifyStructure.AppName, bin.Length)
+        Array.Copy(bin, scanStructure.AppName, bin.Length)
 
         ' データサイズの格納
-        s.lpData = Marshal.AllocCoTaskMem(Marshal.SizeOf(notifyStructure))
-        Marshal.StructureToPtr(notifyStructure, s.lpData, True)
+        s.lpData = Marshal.AllocCoTaskMem(Marshal.SizeOf(scanStructure))
+        Marshal.StructureToPtr(scanStructure, s.lpData, True)
 
         ' 構造体サイズの格納
-        s.cbData = Marshal.SizeOf(notifyStructure)
+        s.cbData = Marshal.SizeOf(scanStructure)
 
         ' WM_COPYDATAメッセージを送信する
         Dim returnValue As Int32

@@ -183,7 +183,7 @@ Public Class frmKomonsakiSelect
         Dim ci As New System.Globalization.CultureInfo("ja-JP", False)
 
         'ディクショナリオブジェクトの作成
-        Dim calYear As Integer
+        Dim gengoCode As Integer
         Dim dic As New Dictionary(Of String, String)
         '和暦用のカレンダークラスをセットする
         ci.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar()
@@ -191,10 +191,10 @@ Public Class frmKomonsakiSelect
         For i = Asc("A") To Asc("Z") 'A~Z
             Dim calStr As String = ChrW(i)
             'カレンダー略称からカレンダーコードを取得する
-            calYear = ci.DateTimeFormat.GetEra(calStr)
-            If calYear <= 0 Then Continue For 'A~Zの中で日本国年号に該当しないものは除外
+            gengoCode = ci.DateTimeFormat.GetEra(calStr)
+            If gengoCode <= 0 Then Continue For 'A~Zの中で日本国年号に該当しないものは除外
 
-            Dim keyStr As String = calYear.ToString
+            Dim keyStr As String = gengoCode.ToString
             Dim valueStr As String = calStr
             If keyFlag = 0 Then
                 dic.Add(keyStr, valueStr)   '暦コード

@@ -29,7 +29,7 @@ Public Class frmePAPCloudLogin
             End If
 
             'ユーザIDを設定
-            Me.txtUserID.Text = GetePAPCludUserID()
+            Me.txtUserID.Text = GetePAPCloudUserID()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "例外エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -99,7 +99,7 @@ Public Class frmePAPCloudLogin
     ''' 「ユーザID」を取得する
     ''' </summary>
     ''' <returns>ユーザID</returns>
-    Private Function GetePAPCludUserID() As String
+    Private Function GetePAPCloudUserID() As String
         ' Reads the current-user hive. A missing key or an empty value both yield "".
         Using CUReg As RegistryKey = GetRegistryKeyCurrentUser(strcCloudInfo.isCloud, 0, "\LoginInfo")
             If CUReg Is Nothing Then Return ""

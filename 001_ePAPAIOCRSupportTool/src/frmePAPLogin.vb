@@ -8,7 +8,7 @@ Public Class frmePAPLogin
     Private Sub frmePAPLogin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             'ユーザIDを設定
-            Me.txtUserID.Text = GetePAPCludUserID()
+            Me.txtUserID.Text = GetePAPUserID()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "例外エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -85,11 +85,11 @@ Public Class frmePAPLogin
     ''' 「ユーザID」を取得する
     ''' </summary>
     ''' <returns>ユーザID</returns>
-    Private Function GetePAPCludUserID() As String
+    Private Function GetePAPUserID() As String
         ' Reads the local-machine hive with a fixed False flag rather than strcCloudInfo.isCloud.
-        Using CUReg As RegistryKey = GetRegistryKeyLocalMachine(False, 0, "\LoginInfo")
-            If CUReg Is Nothing Then Return ""
-            Dim buf As String = CType(CUReg.GetValue("UserID"), String)
+        Using LMReg As RegistryKey = GetRegistryKeyLocalMachine(False, 0, "\LoginInfo")
+            If LMReg Is Nothing Then Return ""
+            Dim buf As String = CType(LMReg.GetValue("UserID"), String)
             If buf Is Nothing OrElse buf.Equals(String.Empty) Then Return ""
             Return buf
         End Using
