@@ -1,4 +1,4 @@
-''' <summary>T5's dialogs: the client selection (frmKomonsakiSelect) and the failed-folder list (frmMessageList).</summary>
+''' <summary>The folder creation's dialogs: the client selection (frmKomonsakiSelect) and the failed-folder list (frmMessageList).</summary>
 Public Class ClientDialogsTests
 
     ''' <summary>A client list shaped as SelectKomonsakiNen returns it.</summary>

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Xml.Linq
 Imports Microsoft.Win32
 
-''' <summary>T3, and T4/T5 in cloud mode, against the e-PAP cloud Web API and SQL Server stand-ins.</summary>
+''' <summary>The e-PAP cloud login, and the data-storage screen and the folder creation in cloud mode, against the e-PAP cloud Web API and SQL Server stand-ins.</summary>
 Public Class CloudTests
 
     Private Shared ReadOnly CloudData As String = Environment.GetEnvironmentVariable("EPAP_CLOUD_DATA")

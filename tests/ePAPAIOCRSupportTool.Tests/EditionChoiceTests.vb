@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>T1: the edition-choice screen from the InstallInfo registry values.</summary>
+''' <summary>The edition-choice screen from the InstallInfo registry values.</summary>
 Public Class EditionChoiceTests
 
     Private Const EpapInstall As String = "SOFTWARE\WOW6432Node\JalnorexSoftware\ePAP\InstallInfo"

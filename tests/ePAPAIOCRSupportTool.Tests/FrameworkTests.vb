@@ -4,7 +4,7 @@ Imports Jalnorex.Pap05.Framework.UI
 Imports Jalnorex.Pap05.Framework.UI.HirobaWebService
 Imports Jalnorex.Pap05.Framework.UI.Tnes.WebService.Attestation
 
-''' <summary>F1 to F3: the framework library's attestation client (against its stand-in), certificate policy and contract types.</summary>
+''' <summary>The framework library's attestation client (against its stand-in), certificate policy and contract types.</summary>
 Public Class FrameworkTests
 
     Private Shared Function Service() As attestation

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports Jalnorex.Pap05.Framework.BusinessLogic
 Imports Jalnorex.Pap05.Framework.Data
 
-''' <summary>T2, T4 and T5 on-premises, against the SQL Server stand-in and the install stand-in's data.</summary>
+''' <summary>The e-PAP login, the data-storage screen and the folder creation on-premises, against the SQL Server stand-in and the install stand-in's data.</summary>
 Public Class OnPremisesTests
 
     Private Shared ReadOnly OfficeDataLib As String = Path.Combine(StandIn.Root, "Pap05DB", "DataLib")

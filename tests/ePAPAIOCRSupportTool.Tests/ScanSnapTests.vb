@@ -1,7 +1,7 @@
 Imports System.Text
 Imports Microsoft.Win32
 
-''' <summary>T4's ScanSnap check, T6 and T7, through the Win32 DLL and ScanSnap Home stand-ins.</summary>
+''' <summary>The data-storage screen's ScanSnap check, the default profile and the scan, through the Win32 DLL and ScanSnap Home stand-ins.</summary>
 Public Class ScanSnapTests
 
     Private Const HomeKey As String = "SOFTWARE\PFU\ScanSnap Software\ScanSnap Home"
