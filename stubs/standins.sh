@@ -4,12 +4,12 @@ STANDIN_PIDS=()
 
 standins_build() {
   local project
-  for project in 001_ePAPAIOCRSupportTool/src/ePAPAIOCRSupportTool.vbproj stubs/SqlServer/SqlServerStandIn.vbproj \
+  for project in ePAPAIOCRSupportTool/src/ePAPAIOCRSupportTool.vbproj stubs/SqlServer/SqlServerStandIn.vbproj \
                  stubs/EpapCloudWebApi/EpapCloudWebApiStandIn.vbproj stubs/Attestation/AttestationStandIn.vbproj \
                  stubs/Install/InstallStandIn.vbproj; do
     dotnet build -nologo -v q "$project" >/tmp/standins-build.log 2>&1 || { cat /tmp/standins-build.log; return 1; }
   done
-  bash stubs/Win32/build.sh 001_ePAPAIOCRSupportTool/src/bin/Debug/net48
+  bash stubs/Win32/build.sh ePAPAIOCRSupportTool/src/bin/Debug/net48
 }
 
 # standin LOG EXE ARGS…: starts one stand-in and waits for its "listening on" line.
@@ -31,7 +31,7 @@ standins_start() {
   mkdir -p "$work/db"
   [ -f "$work/CloudData.xml" ] || cp stubs/EpapCloudWebApi/CloudData.xml "$work/CloudData.xml"
   standin "$work/sqlserver.log" stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe --port 14330 --data "$work/db" \
-    --schema 001_ePAPAIOCRSupportTool/src/Schema/ePAPDB.sql || return 1
+    --schema ePAPAIOCRSupportTool/src/Schema/ePAPDB.sql || return 1
   standin "$work/cloud.log" stubs/EpapCloudWebApi/bin/Debug/net48/EpapCloudWebApiStandIn.exe --port 18080 --data "$work/CloudData.xml" || return 1
   standin "$work/attestation.log" stubs/Attestation/bin/Debug/net48/AttestationStandIn.exe --port 18081 || return 1
   mono stubs/Install/bin/Debug/net48/InstallStandIn.exe --root "$work" --server 127.0.0.1,14330 --cloud-api http://127.0.0.1:18080/

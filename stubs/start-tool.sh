@@ -10,4 +10,4 @@ trap standins_stop EXIT
 root=${EPAP_STANDIN_ROOT:-$HOME/ePAPStandIn}
 standins_start "$root"
 echo "stand-in folder: $root"
-MONO_IOMAP=all mono 001_ePAPAIOCRSupportTool/src/bin/Debug/net48/ePAPAIOCRSupportTool.exe
+MONO_IOMAP=all mono ePAPAIOCRSupportTool/src/bin/Debug/net48/ePAPAIOCRSupportTool.exe

@@ -7,7 +7,7 @@ set -u
 ROOT="$(cd "$(dirname "$0")/../.." && pwd)"
 PORT="${ATTESTATION_PORT:-18081}"
 STANDIN_DIR="$ROOT/stubs/Attestation"
-EXAMPLE_DIR="$ROOT/002_JalnorexPap05FrameworkUI/example"
+EXAMPLE_DIR="$ROOT/JalnorexPap05FrameworkUI/example"
 LOG="$(mktemp /tmp/attestation-example.XXXXXX)"
 STANDIN_PID=
 cleanup() {

@@ -25,7 +25,7 @@ Module Program
         Dim projectDir As String = FindProjectDir()
         Dim port As Integer = 14330
         DataDir = Path.Combine(projectDir, "bin", "data")
-        SchemaPath = Path.Combine(projectDir, "..", "..", "001_ePAPAIOCRSupportTool", "src", "Schema", "ePAPDB.sql")
+        SchemaPath = Path.Combine(projectDir, "..", "..", "ePAPAIOCRSupportTool", "src", "Schema", "ePAPDB.sql")
         For i As Integer = 0 To args.Length - 2 Step 2
             Select Case args(i)
                 Case "--port" : port = Integer.Parse(args(i + 1))
